@@ -1,0 +1,3 @@
+Public Interface IReceiptViewImpression
+    WriteOnly Property AdImpression() As Boolean
+End Interface

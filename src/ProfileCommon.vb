@@ -1,0 +1,5 @@
+Namespace Obsalia
+    Public Class ProfileCommon
+        Inherits System.Web.Profile.ProfileBase
+    End Class
+End Namespace

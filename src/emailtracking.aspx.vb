@@ -45,8 +45,8 @@ Public Class Obsalia_EmailTracking
             ' during the call above it stays False and the user lands on the error page.
             If (_isBannerTracked = True) Then
                 ' The string is compared as a number: "1" or "1.0" goes to the online page, a
-                ' missing parameter counts as 0 and goes to mail/fax, and non-numeric text throws.
-                If (OnlineMailFaxReceipt = 1) Then
+                ' missing parameter or non-numeric text goes to mail/fax.
+                If (IsNumeric(OnlineMailFaxReceipt) AndAlso OnlineMailFaxReceipt = 1) Then
                     'Redirect to Online Receipt Page
                     HttpContext.Current.Response.Redirect("~/Obsalia/User/OnlineReceipt.aspx", False)
                 Else

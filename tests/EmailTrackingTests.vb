@@ -20,6 +20,7 @@ Public Class EmailTrackingTests
     <Fact>
     Public Sub MissingCheckboxRedirectsToMailFaxReceipt()
         Assert.Equal("/Obsalia/User/MailFaxReceipt.aspx", RedirectOf(""))
+        Assert.Equal("/Obsalia/User/MailFaxReceipt.aspx", RedirectOf("?checkbox=on"))
     End Sub
 
     <Fact>

@@ -18,7 +18,7 @@ Public Class EmailTrackingTests
     End Sub
 
     <Fact>
-    Public Sub MissingCheckboxRedirectsToMailFaxReceipt()
+    Public Sub MissingOrNonNumericCheckboxRedirectsToMailFaxReceipt()
         Assert.Equal("/Obsalia/User/MailFaxReceipt.aspx", RedirectOf(""))
         Assert.Equal("/Obsalia/User/MailFaxReceipt.aspx", RedirectOf("?checkbox=on"))
     End Sub

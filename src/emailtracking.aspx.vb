@@ -1,5 +1,5 @@
 Imports System.Web
-Imports System.Web.Httputility
+Imports System.Web.HttpUtility
 Imports System.Web.Security
 Imports System.Web.UI.WebControls
 Imports System.Web.Configuration

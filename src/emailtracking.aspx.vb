@@ -38,7 +38,7 @@ Public Class Obsalia_EmailTracking
             'Do nothing
         Else
             If (Not pageLoadCount = 0) Then Exit Sub
-            impressionPresenter.AddAdImpression(Convert.ToInt16(1), Profile.UserName.ToString(), HttpContext.Current.Request.Url.AbsoluteUri, "ObsaliaReview256x163.jpg", 1, 0)
+            impressionPresenter.AddAdImpression(1, Profile.UserName, HttpContext.Current.Request.Url.AbsoluteUri, "ObsaliaReview256x163.jpg", 1, 0)
             pageLoadCount = 1
             Dim OnlineMailFaxReceipt As String = Me.Request.QueryString("checkbox")
             ' _isBannerTracked changes only through the AdImpression setter, so if nothing sets it
